@@ -84,7 +84,7 @@ Module MDL_COMM
                 End If
 
 
-                waitST = Timer
+                waitST = DateAndTime.Timer
 
                 PJ_Serial.Write(buf, 0, buf.Length)
 
@@ -92,9 +92,9 @@ Module MDL_COMM
 
                     ' Timer counts seconds since midnight and drops back to zero at midnight, so
                     ' the start time is reset instead of waiting for a deadline that never comes.
-                    If Timer < waitST Then
-                        waitST = Timer
-                    ElseIf Timer > waitST + tout Then
+                    If DateAndTime.Timer < waitST Then
+                        waitST = DateAndTime.Timer
+                    ElseIf DateAndTime.Timer > waitST + tout Then
                         pErrorCode = "101"
                         pErrorCmmt = "Send TimeOut!!"
                         Return False
@@ -149,14 +149,14 @@ Module MDL_COMM
                 Dim waitST As Single
                 Dim iCount As Short
 
-                waitST = Timer
+                waitST = DateAndTime.Timer
 
                 Do
 
                     ' Same midnight reset of the start time as in SendCommand_PJ.
-                    If Timer < waitST Then
-                        waitST = Timer
-                    ElseIf Timer > waitST + tout Then
+                    If DateAndTime.Timer < waitST Then
+                        waitST = DateAndTime.Timer
+                    ElseIf DateAndTime.Timer > waitST + tout Then
 
 
                         iCount = CType(PJ_Serial.BytesToRead, Short)
