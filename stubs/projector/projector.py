@@ -8,11 +8,10 @@ counters, MCGD and home-position blocks, light on/off and the colour sensor.
 Frames: 2 command bytes, 2 zero bytes, a length byte, the data, a checksum (low byte
 of the sum of all before it). Replies: first byte + 0x20, the second byte, 2 zero
 bytes, length, data, checksum. "rslog off\\r\\n" is answered "<ok>\\n".
-With --state FILE it writes its state there as JSON after every frame.
+With --state FILE it writes its state there, a key=value line each, after every frame.
 Mono's SerialPort needs ptyshim.so (LD_PRELOAD) to open a pseudo-terminal.
 """
 import argparse
-import json
 import os
 import pty
 import selectors
@@ -75,15 +74,15 @@ class Projector:
         if not self.state_file:
             return
         state = {
-            "model": self.model, "power": self.status(), "light": self.light,
-            "eeprom": self.eeprom.hex(), "hours": {str(k): v for k, v in self.hours.items()},
-            "blocks": {k: v.hex() for k, v in self.blocks.items()},
-            "serial_number": self.serial_number, "lens_center_stored": self.lens_center_stored,
-            "memory_copies": self.memory_copies,
+            "model": self.model, "power": self.status(), "light": int(self.light),
+            "eeprom": self.eeprom.hex(), "serial_number": self.serial_number,
+            "lens_center_stored": self.lens_center_stored, "memory_copies": self.memory_copies,
         }
+        state.update(("hour%02X" % k, v) for k, v in self.hours.items())
+        state.update(("block" + k, v.hex()) for k, v in self.blocks.items())
         tmp = self.state_file + ".tmp"
         with open(tmp, "w") as f:
-            json.dump(state, f)
+            f.writelines("%s=%s\n" % kv for kv in state.items())
         os.replace(tmp, self.state_file)
 
     def answer(self, frame, dc):
@@ -204,7 +203,7 @@ def main():
     ap.add_argument("--power", choices=("standby", "on", "save"), default="standby")
     ap.add_argument("--tcp-port", type=int, default=43728)
     ap.add_argument("--serial", default="/dev/ttyUSB0", help="link made to the pty; '' for none")
-    ap.add_argument("--state", default="", help="JSON file of the state, written after each frame")
+    ap.add_argument("--state", default="", help="file of the state (key=value lines), written after each frame")
     args = ap.parse_args()
     power = {"standby": STANDBY, "on": LAMP_ON, "save": POWER_SAVE}[args.power]
     projector = Projector(args.model, power, args.state)
