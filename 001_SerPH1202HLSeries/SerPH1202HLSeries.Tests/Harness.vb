@@ -10,7 +10,7 @@ Public Module Harness
     Public Const TcpPort As Integer = 43728
     Public ReadOnly ToolDir As String = Path.GetDirectoryName(GetType(formMain).Assembly.Location)
     Public ReadOnly Messages As New List(Of String)
-    ''' <summary>Button text for a message box, from its text; default OK or Yes.</summary>
+    ''' <summary>Button text for a message box, from its text; where the box has no such button, its last (No, Cancel).</summary>
     Public Answer As Func(Of String, String) = Function(m) "OK"
     ''' <summary>The file a file dialog picks.</summary>
     Public PickFile As String = ""
@@ -69,6 +69,8 @@ Public Module Harness
     Public Function OpenMain(Optional ini As String = Nothing) As formMain
         File.Copy(Path.Combine(RepoRoot(), "001_SerPH1202HLSeries", "src", "Ser_PH1202HLSeries.ini"), IniFile, True)
         If ini IsNot Nothing Then File.WriteAllText(IniFile, ini)
+        File.Copy(Path.Combine(RepoRoot(), "002_LDCALIB", "src", "LD_CALIB.ini"), Path.Combine(ToolDir, "Bin", "LD_CALIB.ini"), True)
+        File.Delete(Path.Combine(ToolDir, "Bin", "EEPROM.bin"))
         For Each d In {"File", "Result"}
             If Directory.Exists(Path.Combine(ToolDir, d)) Then Directory.Delete(Path.Combine(ToolDir, d), True)
         Next
@@ -107,6 +109,18 @@ Public Module Harness
         Loop While (DateTime.Now - t).TotalSeconds < seconds
     End Sub
 
+    ''' <summary>Runs action once, from its own timer, when a window of the named form is shown.</summary>
+    Public Sub WhenShown(formName As String, action As Action)
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim o = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Name = formName AndAlso x.Visible)
+                               If o Is Nothing Then Exit Sub
+                               t.Stop()
+                               action()
+                           End Sub
+        t.Start()
+    End Sub
+
     Public Function CallPrivate(obj As Object, name As String, ParamArray args() As Object) As Object
         Return obj.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
     End Function
@@ -128,7 +142,7 @@ Public Module Harness
                 Messages.Add(text)
                 Dim want = Answer(text)
                 Dim b = o.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text = want)
-                If b Is Nothing Then b = o.Controls.OfType(Of Button)().First()
+                If b Is Nothing Then b = o.Controls.OfType(Of Button)().Last()
                 b.PerformClick()
             ElseIf o.GetType().Name = "DialogForm" Then
                 AllControls(o).OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = PickFile

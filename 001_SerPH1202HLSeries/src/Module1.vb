@@ -49,14 +49,13 @@ Module Module1
             fname = fname.Replace("""", "")
             ' This reads key mKeyHeader & StartNum, then the following numbers up to 1000,
             ' stopping at the first missing key. Index 0 holds key StartNum. If the first key is
-            ' missing, the result is one element that was never set.
+            ' missing, the result is one element holding CHR_ERROR.
             For i = StartNum To 1000
                 sKey = mKeyHeader & CStr(i)
                 retval = GetPrivateProfileString(mSection, sKey, CHR_ERROR, retStr, retStr.Length, fname)
                 cKey = Left(retStr, retval)
                 If cKey = CHR_ERROR Then
-                    ' This is reached only when counting starts at 0 or below.
-                    If i = 0 Then
+                    If i = StartNum Then
                         s(0) = CHR_ERROR
                         Return s
                     Else
