@@ -193,8 +193,8 @@ class Link:
                 print("no answer for:", frame.hex(" "), file=sys.stderr, flush=True)
                 continue
             reply = bytes((frame[0] + 0x20, frame[1], 0, 0, len(data))) + data
-            self.write(reply + bytes((checksum(reply),)))
             self.projector.save()
+            self.write(reply + bytes((checksum(reply),)))
 
 
 def main():
