@@ -91,6 +91,16 @@ Public Module Harness
         pLan_Port = TcpPort
     End Sub
 
+    ''' <summary>The stand-in started with model, the main window open (DC with dc) and START pressed.</summary>
+    Public Function Ready(model As String, Optional dc As Boolean = False) As formMain
+        StartProjector(model)
+        Dim f = OpenMain()
+        If dc Then SetDcMode(f)
+        f.btSTART.PerformClick()
+        Assert.Equal("READY!!", f.lbSTATUS.Text)
+        Return f
+    End Function
+
     Public ReadOnly Property IniFile As String
         Get
             Return Path.Combine(ToolDir, "Ser_PH1202HLSeries.ini")

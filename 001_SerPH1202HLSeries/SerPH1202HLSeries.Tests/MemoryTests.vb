@@ -7,14 +7,6 @@ Public Class MemoryTests
         StopProjector()
     End Sub
 
-    Private Function Ready(model As String) As formMain
-        StartProjector(model)
-        Dim f = OpenMain()
-        f.btSTART.PerformClick()
-        Assert.Equal("READY!!", f.lbSTATUS.Text)
-        Return f
-    End Function
-
     <Fact>
     Public Sub BackUp_SavesDriverMemoryToFile()
         Dim f = Ready("PH1202HL")

@@ -7,15 +7,6 @@ Public Class OperationTests
         StopProjector()
     End Sub
 
-    Private Function Ready(model As String, Optional dc As Boolean = False) As formMain
-        StartProjector(model)
-        Dim f = OpenMain()
-        If dc Then SetDcMode(f)
-        f.btSTART.PerformClick()
-        Assert.Equal("READY!!", f.lbSTATUS.Text)
-        Return f
-    End Function
-
     Private Shared Sub SetHour(item As Byte, seconds As Integer)
         Dim b = BitConverter.GetBytes(seconds)
         SendFrame(3, &H8B, 0, 0, 5, item, b(0), b(1), b(2), b(3))
