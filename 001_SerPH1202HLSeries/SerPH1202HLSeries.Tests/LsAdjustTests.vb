@@ -29,9 +29,7 @@ Public Class LsAdjustTests
 
     <Fact>
     Public Sub LsAdjust_LV()
-        StartProjector("PH1202HL")
-        Dim f = OpenMain()
-        f.btSTART.PerformClick()
+        Dim f = Ready("PH1202HL")
         AdjustUntilCancelled(f)
         For Each opt In {"/LV /CR", "/LV /CSY", "/LV /CSB"}
             Assert.True(CallPrivate(f, "execLD_CALIB", opt), opt)
@@ -47,12 +45,9 @@ Public Class LsAdjustTests
 
     <Fact>
     Public Sub LsAdjust_DC_PassesCinemaGain()
-        StartProjector("NC1201L-A")
+        Dim f = Ready("NC1201L-A", True)
         Dim ldIni = Path.Combine(ToolDir, "Bin", "LD_CALIB.ini")
-        Dim f = OpenMain()
         File.WriteAllText(ldIni, File.ReadAllText(ldIni).Replace("Gain=1", "Gain=0.5"))
-        SetDcMode(f)
-        f.btSTART.PerformClick()
         Answer = Function(m) If(m.EndsWith("Correct?"), "Yes", "OK")
         AdjustUntilCancelled(f)
         For Each opt In {"/CR", "/CSY", "/CSB", "/DW"}

@@ -36,11 +36,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartButton_DC_MatchesModelDcList()
-        StartProjector("NC1201L-A")
-        Dim f = OpenMain()
-        SetDcMode(f)
-        f.btSTART.PerformClick()
-        Assert.Equal("READY!!", f.lbSTATUS.Text)
+        Dim f = Ready("NC1201L-A", True)
         Assert.Equal("NC1201L-A", f.lbMODEL.Text)
     End Sub
 
