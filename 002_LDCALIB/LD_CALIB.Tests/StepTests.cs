@@ -69,5 +69,14 @@ namespace LD_CALIB.Tests
                 Assert.NotEqual("", end[2]);
             }
         }
+
+        [Fact]
+        public void GetMyIniKeyNum_MissingFirstKey_IsErrorMarker()
+        {
+            string ini = Path.Combine(Path.GetTempPath(), "ldcalib-keys.ini");
+            File.WriteAllText(ini, "[MODEL]\r\nM1=A\r\nM2=B\r\n");
+            Assert.Equal(new[] { "A", "B" }, Module1.GetMyIniKeyNum(ini, "MODEL", "M"));
+            Assert.Equal(new[] { Module1.CHR_ERROR }, Module1.GetMyIniKeyNum(ini, "MODEL_DC", "M"));
+        }
     }
 }

@@ -514,6 +514,11 @@ namespace LD_CALIB
 				}
 				else
 				{ // LAN mode		
+					if (objSck != null)
+					{
+						// A link opened again without a close: the earlier client is closed first.
+						objSck.Close();
+					}
 					objSck = new TcpClient();
 					objSck.Connect(pIPAddress, pLan_Port);
 					objStm = objSck.GetStream();
@@ -524,6 +529,11 @@ namespace LD_CALIB
 			catch (Exception)
 			{
 				
+				if (!Module1.pLVMode && objSck != null)
+				{
+					// The client of a failed connect is closed here; the callers do not close it.
+					objSck.Close();
+				}
 				Module1.pErrorCode = "100";
 				Module1.pErrorCmmt = Conversions.ToString("PJ " + Interaction.IIf(Module1.pLVMode, "Comm", "Socket") + " Open Error!!");
 				ComOpen_PJRet = false;
@@ -544,7 +554,10 @@ namespace LD_CALIB
 			{
 				try
 				{
-					objStm.Close();
+					if (objStm != null)
+					{
+						objStm.Close();
+					}
 					objSck.Close();
 				}
 				catch (Exception)

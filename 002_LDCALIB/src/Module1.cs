@@ -131,8 +131,8 @@ internal static class Module1
                 string tmpResult = Strings.Left(cR, nSize);
                 if (tmpResult == CHR_ERROR) // If wrong key then break, then REDIM for j-1  
                 {
-                    // This only happens when StartNum is 0 or less and the first key is absent.
-                    if (j == 0)
+                    // The first key is absent: the result is the error marker alone.
+                    if (j == StartNum)
                     {
                         result[0] = CHR_ERROR;
                         return result;
