@@ -35,6 +35,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub StartButton_LampOn_AsksForStandByAndLeavesExitUsable()
+        StartProjector(power:="on")
+        Dim f = OpenMain()
+        f.btSTART.PerformClick()
+        Assert.Contains("Please set normal stand-by mode!!", Messages)
+        Assert.Equal("START Button Click!!", f.lbINFO.Text)
+        f.btEXIT.PerformClick()
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub StartButton_DC_MatchesModelDcList()
         Dim f = Ready("NC1201L-A", True)
         Assert.Equal("NC1201L-A", f.lbMODEL.Text)

@@ -51,8 +51,9 @@ Module MDL_COMM
     Sub ComClose_PJ(ByVal dc_ As Boolean)
         If dc_ = True Then
             Try
-                ' Errors are ignored here, including closing when no connection was ever opened.
-                objStm.Close()
+                ' Errors are ignored here, including closing when no connection was ever opened. A
+                ' failed connect leaves no stream, and its client is still closed.
+                If objStm IsNot Nothing Then objStm.Close()
                 objSck.Close()
             Catch ex As Exception
             End Try

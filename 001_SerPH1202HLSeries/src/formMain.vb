@@ -288,6 +288,7 @@ Public Class formMain
 
         If formUsage.ShowDialog <> Windows.Forms.DialogResult.OK Then
             formUpdate(eMainStatus.nERROR)
+            Exit Sub
         End If
         formUpdate(eMainStatus.nRUN_WAIT)
     End Sub
@@ -308,6 +309,7 @@ Public Class formMain
                 If Not chkPJStatus(ePJ_INFO_REQ.nIDLE, ePJ_INFO_REQ.nPWOER_SAVE) Then
                     If pMainStatus = eMainStatus.nERROR Then Exit Sub
                     MsgBox("Please set normal stand-by mode!!", MsgBoxStyle.Information)
+                    formUpdate(eMainStatus.nIDLE)
                     Exit Sub
                 End If
                 ' LV only: set the stand-by mode, then wait up to fPowerWait for the idle state

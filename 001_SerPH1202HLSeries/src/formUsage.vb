@@ -216,9 +216,10 @@ Public Class formUsage
 
         pREAD_f = True
 
-        formUpdate(eLocalStatus.nIDLE)
-
+        ' The bar moves before nIDLE, as its change event sets nCHANGE.
         sbMAIN.Value = pUsage(pCurMode)
+
+        formUpdate(eLocalStatus.nIDLE)
 
         ' Set after formUpdate, because nIDLE clears lbSTATUS.
         lbSTATUS.Text = "COMPLETE!!"
@@ -416,9 +417,9 @@ Public Class formUsage
         Next
 
 
-        formUpdate(eLocalStatus.nIDLE)
-
         sbMAIN.Value = pUsage(pCurMode)
+
+        formUpdate(eLocalStatus.nIDLE)
 
         lbSTATUS.Text = "COMPLETE!!"
 
