@@ -514,11 +514,8 @@ namespace LD_CALIB
 				}
 				else
 				{ // LAN mode		
-					if (objSck != null)
-					{
-						// A link opened again without a close: the earlier client is closed first.
-						objSck.Close();
-					}
+					// A link opened again without a close: the earlier client is closed first.
+					ComClose_PJ();
 					objSck = new TcpClient();
 					objSck.Connect(pIPAddress, pLan_Port);
 					objStm = objSck.GetStream();
@@ -529,11 +526,8 @@ namespace LD_CALIB
 			catch (Exception)
 			{
 				
-				if (!Module1.pLVMode && objSck != null)
-				{
-					// The client of a failed connect is closed here; the callers do not close it.
-					objSck.Close();
-				}
+				// A failed open is closed here; the callers close only an opened link.
+				ComClose_PJ();
 				Module1.pErrorCode = "100";
 				Module1.pErrorCmmt = Conversions.ToString("PJ " + Interaction.IIf(Module1.pLVMode, "Comm", "Socket") + " Open Error!!");
 				ComOpen_PJRet = false;
