@@ -19,10 +19,10 @@ internal static class Module1
     public const string CHR_ERROR = "_ERR_";
 
     // ====== TEST & CALIBRATION LIST =====
-    public static string pModellist_ini = null; // as String
+    public static string pModellist_ini = null;
 
     // ====== MODEL INI FILE =====
-    public static string pModel_ini = null; // as String
+    public static string pModel_ini = null;
 
     public static string pErrorCode;
     public static string pErrorCmmt;
@@ -30,7 +30,7 @@ internal static class Module1
     // ===== FILE: END.CSV =====
     // Contents: "OK" or "PASS" or "ERR"
     // For Calibration: "OK" or "ERR" with optional CODE and general comment
-    public static string pEND_CSV = null; // as String
+    public static string pEND_CSV = null;
     public enum eEND_CSV
     {
         nERR = -1,
@@ -210,7 +210,6 @@ internal static class Module1
     // return path converted the current directory
     public static string ChangePath(string data)
     {
-        string result;
         string saveCurrent;
 
         // Only paths beginning with "." are treated as relative. Absolute or plain names are
@@ -228,23 +227,21 @@ internal static class Module1
             // For example, ".\cfg\a.ini" becomes "<exe folder>\cfg\a.ini".
             My.MyProject.Computer.FileSystem.CurrentDirectory = curDir;
 
-            string item = My.MyProject.Computer.FileSystem.GetParentPath(data);
-            item = My.MyProject.Computer.FileSystem.GetDirectoryInfo(item).FullName;
-            string str2 = My.MyProject.Computer.FileSystem.GetName(data);
-            result = item + @"\" + str2;
+            string parentPath = My.MyProject.Computer.FileSystem.GetParentPath(data);
+            parentPath = My.MyProject.Computer.FileSystem.GetDirectoryInfo(parentPath).FullName;
+            string fileName = My.MyProject.Computer.FileSystem.GetName(data);
+            return parentPath + @"\" + fileName;
         }
-        catch (Exception exception1)
+        catch (Exception ex)
         {
             // On any resolution failure the input is returned as given.
-            result = data;
+            return data;
         }
         finally
         {
             // The process-wide current directory is always put back, even after a failure.
             My.MyProject.Computer.FileSystem.CurrentDirectory = saveCurrent; // restore current directory
         }
-
-        return result;
     }
 
     // Discription: writes [OK]/[ERR]/[PASS] result or deletes the result file.
@@ -259,7 +256,6 @@ internal static class Module1
     //   True if no error
     public static bool END_csv_(eEND_CSV res = eEND_CSV.nOK, string code = "", string cmmt = "", bool Clear_ = false)
     {
-        bool result;
         try
         {
             string outData = "";
@@ -281,8 +277,7 @@ internal static class Module1
                     // A missing file on clear still counts as success.
                     My.MyProject.Computer.FileSystem.DeleteFile(pEND_CSV);
                 }
-                result = true;
-                return result;
+                return true;
             }
 
             switch (res)
@@ -308,19 +303,17 @@ internal static class Module1
                 default:
                     {
                         // nNONE and nIDLE write nothing and report failure.
-                        result = false;
-                        return result;
+                        return false;
                     }
             }
             // The file is overwritten, not appended, in the system ANSI code page.
             My.MyProject.Computer.FileSystem.WriteAllText(pEND_CSV, outData, false, Encoding.Default);
-            result = true;
+            return true;
         }
         catch (Exception ex)
         {
-            result = false;
+            return false;
         }
-        return result;
     }
 
     // Get all COM ports list as array
