@@ -25,7 +25,6 @@ namespace LD_CALIB
 		/// </summary>
 		public static bool sendCmd_PJ(string cmd_, string ack_)
 		{
-			bool sendCmd_PJRet = default;
 			int jx = 0;
 			string[] s0 = null;
 			byte[] bx = null;
@@ -56,8 +55,7 @@ namespace LD_CALIB
 				float tout = 5;
 				if (!SendCommand_PJ(ref bx, ref tout))
 				{
-					sendCmd_PJRet = false;
-					return sendCmd_PJRet;
+					return false;
 				}
 				s0 = Strings.Split(ack_, " ");
 				bx = new byte[s0.Length - 1 + 1];
@@ -65,8 +63,7 @@ namespace LD_CALIB
 				tout = 5;
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
 				{
-					sendCmd_PJRet = false;
-					return sendCmd_PJRet;
+					return false;
 				}
 				// Each expected acknowledgement token must match the received byte at the same
 				// position, except "XX" in any case, which accepts any byte. The reply length is
@@ -80,22 +77,19 @@ namespace LD_CALIB
 						{
 							Module1.pErrorCode = "108";
 							Module1.pErrorCmmt = "PJ Ack Data Incorrect!!";
-							sendCmd_PJRet = false;
-							return sendCmd_PJRet;
+							return false;
 						}
 					}
 				}
 				
-				sendCmd_PJRet = true;
-				return sendCmd_PJRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "112";
 				Module1.pErrorCmmt = "sendCmd_PJ Exception:" + ex.Message;
-				sendCmd_PJRet = false;
-				return sendCmd_PJRet;
+				return false;
 			}
 		}
 		
@@ -105,7 +99,6 @@ namespace LD_CALIB
 		/// </summary>
 		public static bool sendCmd_LIGHT_ONOFF(bool on_, bool lv_)
 		{
-			bool sendCmd_LIGHT_ONOFFRet = default;
 			string s2 = "";
 			string s1 = "";
 			
@@ -123,27 +116,23 @@ namespace LD_CALIB
 				}
 				if (!sendCmd_PJ(s1, s2))
 				{
-					sendCmd_LIGHT_ONOFFRet = false;
-					return sendCmd_LIGHT_ONOFFRet;
+					return false;
 				}
 				
-				sendCmd_LIGHT_ONOFFRet = true;
-				return sendCmd_LIGHT_ONOFFRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "114";
 				Module1.pErrorCmmt = "sendCmd_LIGHT_ONOFF Exception:" + ex.Message;
-				sendCmd_LIGHT_ONOFFRet = false;
-				return sendCmd_LIGHT_ONOFFRet;
+				return false;
 			}
 		}
 		
 		
 		public static bool sendCmd_RSLOG_OFF()
 		{
-			bool sendCmd_RSLOG_OFFRet = default;
 			string s2 = "";
 			string s1 = "";
 			
@@ -155,25 +144,21 @@ namespace LD_CALIB
 				s2 = "3C 6F 6B 3E 0A";
 				if (!sendCmd_PJ(s1, s2))
 				{
-					sendCmd_RSLOG_OFFRet = false;
-					return sendCmd_RSLOG_OFFRet;
+					return false;
 				}
 				
-				sendCmd_RSLOG_OFFRet = true;
-				return sendCmd_RSLOG_OFFRet;
+				return true;
 			}
 			catch (Exception)
 			{
 				
-				sendCmd_RSLOG_OFFRet = false;
-				return sendCmd_RSLOG_OFFRet;
+				return false;
 			}
 		}
 		
 		
 		public static bool sendCmd_PJ_Revision_Write(int rev_, bool lv_)
 		{
-			bool sendCmd_PJ_Revision_WriteRet = default;
 			string s2 = "";
 			string s1 = "";
 			
@@ -195,27 +180,23 @@ namespace LD_CALIB
 				
 				if (!sendCmd_PJ(s1, s2))
 				{
-					sendCmd_PJ_Revision_WriteRet = false;
-					return sendCmd_PJ_Revision_WriteRet;
+					return false;
 				}
 				
-				sendCmd_PJ_Revision_WriteRet = true;
-				return sendCmd_PJ_Revision_WriteRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "113";
 				Module1.pErrorCmmt = "sendCmd_PJ_Revision_Write Exception:" + ex.Message;
-				sendCmd_PJ_Revision_WriteRet = false;
-				return sendCmd_PJ_Revision_WriteRet;
+				return false;
 			}
 		}
 		
 		
 		public static bool sendCmd_PJ_Sensor_Read(Module1.eSensorColor color_, ref int value, bool lv_)
 		{
-			bool sendCmd_PJ_Sensor_ReadRet = default;
 			int jx = 0;
 			string[] s0 = null;
 			byte[] bx = null;
@@ -260,8 +241,7 @@ namespace LD_CALIB
 				float tout = 5;
 				if (!SendCommand_PJ(ref bx, ref tout))
 				{
-					sendCmd_PJ_Sensor_ReadRet = false;
-					return sendCmd_PJ_Sensor_ReadRet;
+					return false;
 				}
 				
 				// Both P1 positions in the reply are the sensor reading, so they are treated as
@@ -273,8 +253,7 @@ namespace LD_CALIB
 				
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
 				{
-					sendCmd_PJ_Sensor_ReadRet = false;
-					return sendCmd_PJ_Sensor_ReadRet;
+					return false;
 				}
 				for (jx = 0; jx <= s0.Length - 1; jx++)
 				{
@@ -284,8 +263,7 @@ namespace LD_CALIB
 						{
 							Module1.pErrorCode = "108";
 							Module1.pErrorCmmt = "PJ Ack Data Incorrect!!";
-							sendCmd_PJ_Sensor_ReadRet = false;
-							return sendCmd_PJ_Sensor_ReadRet;
+							return false;
 						}
 					}
 				}
@@ -301,22 +279,19 @@ namespace LD_CALIB
 					value = bx[9] * 256 + bx[10];
 				}
 				
-				sendCmd_PJ_Sensor_ReadRet = true;
-				return sendCmd_PJ_Sensor_ReadRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "111";
 				Module1.pErrorCmmt = "sendCmd_PJ_Sensor_Read Exception:" + ex.Message;
-				sendCmd_PJ_Sensor_ReadRet = false;
-				return sendCmd_PJ_Sensor_ReadRet;
+				return false;
 			}
 		}
 		
 		public static bool sendCmd_PJ_Memory_Read(ref byte[] buf, bool lv_)
 		{
-			bool sendCmd_PJ_Memory_ReadRet = default;
 			int jx = 0;
 			int jy = 0;
 			string[] s0 = null;
@@ -351,8 +326,7 @@ namespace LD_CALIB
 				float tout = 5;
 				if (!SendCommand_PJ(ref bx, ref tout))
 				{
-					sendCmd_PJ_Memory_ReadRet = false;
-					return sendCmd_PJ_Memory_ReadRet;
+					return false;
 				}
 				
 				s0 = Strings.Split(s2, " ");
@@ -365,8 +339,7 @@ namespace LD_CALIB
 				
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
 				{
-					sendCmd_PJ_Memory_ReadRet = false;
-					return sendCmd_PJ_Memory_ReadRet;
+					return false;
 				}
 				for (jx = 0; jx <= s0.Length - 1; jx++)
 				{
@@ -376,8 +349,7 @@ namespace LD_CALIB
 						{
 							Module1.pErrorCode = "108";
 							Module1.pErrorCmmt = "PJ Ack Data Incorrect!!";
-							sendCmd_PJ_Memory_ReadRet = false;
-							return sendCmd_PJ_Memory_ReadRet;
+							return false;
 						}
 					}
 				}
@@ -388,23 +360,20 @@ namespace LD_CALIB
 					buf[jy - s0.Length] = bx[jy];
 				}
 				
-				sendCmd_PJ_Memory_ReadRet = true;
-				return sendCmd_PJ_Memory_ReadRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "110";
 				Module1.pErrorCmmt = "sendCmd_PJ_Memory_Read Exception:" + ex.Message;
-				sendCmd_PJ_Memory_ReadRet = false;
-				return sendCmd_PJ_Memory_ReadRet;
+				return false;
 			}
 		}
 		
 		
 		public static bool sendCmd_PJ_Memory_Write(byte[] buf, bool lv_)
 		{
-			bool sendCmd_PJ_Memory_WriteRet = default;
 			int jx = 0;
 			int jy = 0;
 			string[] s0 = null;
@@ -448,8 +417,7 @@ namespace LD_CALIB
 				float tout = 5;
 				if (!SendCommand_PJ(ref bx, ref tout))
 				{
-					sendCmd_PJ_Memory_WriteRet = false;
-					return sendCmd_PJ_Memory_WriteRet;
+					return false;
 				}
 				
 				s0 = Strings.Split(s2, " ");
@@ -458,8 +426,7 @@ namespace LD_CALIB
 				tout = 5;
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
 				{
-					sendCmd_PJ_Memory_WriteRet = false;
-					return sendCmd_PJ_Memory_WriteRet;
+					return false;
 				}
 				for (jx = 0; jx <= s0.Length - 1; jx++)
 				{
@@ -469,28 +436,24 @@ namespace LD_CALIB
 						{
 							Module1.pErrorCode = "108";
 							Module1.pErrorCmmt = "PJ Ack Data Incorrect!!";
-							sendCmd_PJ_Memory_WriteRet = false;
-							return sendCmd_PJ_Memory_WriteRet;
+							return false;
 						}
 					}
 				}
 				
-				sendCmd_PJ_Memory_WriteRet = true;
-				return sendCmd_PJ_Memory_WriteRet;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "106";
 				Module1.pErrorCmmt = "sendCmd_PJ_Memory_Write Exception:" + ex.Message;
-				sendCmd_PJ_Memory_WriteRet = false;
-				return sendCmd_PJ_Memory_WriteRet;
+				return false;
 			}
 		}
 		
 		public static bool ComOpen_PJ()
 		{
-			bool ComOpen_PJRet = default;
 			try
 			{
 				// pLVMode selects the serial link; otherwise a TCP connection to
@@ -521,7 +484,7 @@ namespace LD_CALIB
 					objStm = objSck.GetStream();
 				}
 				
-				ComOpen_PJRet = true;
+				return true;
 			}
 			catch (Exception)
 			{
@@ -530,9 +493,8 @@ namespace LD_CALIB
 				ComClose_PJ();
 				Module1.pErrorCode = "100";
 				Module1.pErrorCmmt = Conversions.ToString("PJ " + Interaction.IIf(Module1.pLVMode, "Comm", "Socket") + " Open Error!!");
-				ComOpen_PJRet = false;
+				return false;
 			}
-			return ComOpen_PJRet;
 		}
 		
 		public static void ComClose_PJ()
@@ -562,7 +524,6 @@ namespace LD_CALIB
 		
 		private static bool SendCommand_PJ(ref byte[] buf, ref float tout)
 		{
-			bool SendCommand_PJRet = default;
 			try
 			{
 				if (Module1.pLVMode)
@@ -594,8 +555,7 @@ namespace LD_CALIB
 						{
 							Module1.pErrorCode = "101";
 							Module1.pErrorCmmt = "PJ Send TimeOut!!";
-							SendCommand_PJRet = false;
-							return SendCommand_PJRet;
+							return false;
 						}
 						// DoEvents keeps the form responsive while polling, so UI events can run
 						// during a command.
@@ -611,21 +571,19 @@ namespace LD_CALIB
 					
 				}
 				
-				SendCommand_PJRet = true;
+				return true;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "104";
 				Module1.pErrorCmmt = "SendCommand_PJ Exception:" + ex.Message;
-				SendCommand_PJRet = false;
+				return false;
 			}
-			return SendCommand_PJRet;
 		}
 		
 		private static bool GetResponce_PJ(ref Int16 ilen, ref float tout, ref byte[] Rcvbuf)
 		{
-			bool GetResponce_PJRet = default;
 			Int16 ax = 0;
 			
 			try
@@ -651,20 +609,17 @@ namespace LD_CALIB
 							{
 								Module1.pErrorCode = "102";
 								Module1.pErrorCmmt = "PJ No Response!!";
-								GetResponce_PJRet = false;
-								return GetResponce_PJRet;
+								return false;
 							}
 							Module1.pErrorCode = "103";
 							Module1.pErrorCmmt = "PJ Receive TimeOut";
-							GetResponce_PJRet = false;
-							return GetResponce_PJRet;
+							return false;
 						}
 						Application.DoEvents();
 					} while (!(PJ_Serial.BytesToRead >= ilen));
 					
 					PJ_Serial.Read(Rcvbuf, 0, (int) ilen);
-					GetResponce_PJRet = true;
-					return GetResponce_PJRet;
+					return true;
 				} // Receive data timeout loop End
 				// LAN mode
 				DateTime st = DateTime.Now;
@@ -674,8 +629,7 @@ namespace LD_CALIB
 					if ((objSck.Available >= ilen))
 					{
 						objStm.Read(Rcvbuf, 0, (int) ilen);
-						GetResponce_PJRet = true;
-						return GetResponce_PJRet;
+						return true;
 					}
 					Application.DoEvents();
 				} while (!((DateTime.Now.Subtract(st).TotalSeconds >= tout * 2)));
@@ -692,17 +646,15 @@ namespace LD_CALIB
 					Module1.pErrorCode = "103";
 					Module1.pErrorCmmt = "PJ Receive TimeOut";
 				}
-				GetResponce_PJRet = false;
-				return GetResponce_PJRet;
+				return false;
 			}
 			catch (Exception ex)
 			{
 				
 				Module1.pErrorCode = "105";
 				Module1.pErrorCmmt = "GetResponce_PJ Exception:" + ex.Message;
-				GetResponce_PJRet = false;
+				return false;
 			}
-			return GetResponce_PJRet;
 		}
 	}
 }
