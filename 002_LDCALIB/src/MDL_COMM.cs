@@ -35,7 +35,7 @@ namespace LD_CALIB
 			{
 				sum = 0;
 				s0 = Strings.Split(cmd_, " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				// All tokens but the last are parsed as hex here; the last one is either the
 				// checksum placeholder or a literal byte, so it is handled after the loop.
 				for (jx = 0; jx <= s0.Length - 2; jx++)
@@ -58,7 +58,7 @@ namespace LD_CALIB
 					return false;
 				}
 				s0 = Strings.Split(ack_, " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				tox = Convert.ToInt16(bx.Length);
 				tout = 5;
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
@@ -106,12 +106,12 @@ namespace LD_CALIB
 			{
 				if (lv_)
 				{
-					s1 = Conversions.ToString("03 CD 00 00 01 " + Interaction.IIf(on_, "01", "00") + " CKS");
-					s2 = Conversions.ToString("23 CD xx xx 02 " + Interaction.IIf(on_, "01", "00") + " 00 xx");
+					s1 = "03 CD 00 00 01 " + (on_ ? "01" : "00") + " CKS";
+					s2 = "23 CD xx xx 02 " + (on_ ? "01" : "00") + " 00 xx";
 				}
 				else
 				{
-					s1 = Conversions.ToString("03 2F 00 00 02 12 " + Interaction.IIf(on_, "01", "02") + " CKS");
+					s1 = "03 2F 00 00 02 12 " + (on_ ? "01" : "02") + " CKS";
 					s2 = "23 2F xx xx 02 12 00 xx";
 				}
 				if (!sendCmd_PJ(s1, s2))
@@ -219,7 +219,7 @@ namespace LD_CALIB
 				
 				sum = 0;
 				s0 = Strings.Split(s1, " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				for (jx = 0; jx <= s0.Length - 2; jx++)
 				{
 					if (s0[jx] == "P1")
@@ -247,7 +247,7 @@ namespace LD_CALIB
 				// Both P1 positions in the reply are the sensor reading, so they are treated as
 				// wildcards when checking.
 				s0 = Strings.Split(s2.Replace("P1", "xx"), " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				Int16 tox = Convert.ToInt16(bx.Length);
 				tout = 5;
 				
@@ -315,7 +315,7 @@ namespace LD_CALIB
 				
 				sum = 0;
 				s0 = Strings.Split(s1, " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				for (jx = 0; jx <= s0.Length - 2; jx++)
 				{
 					bx[jx] = Conversions.ToByte("&H" + s0[jx]);
@@ -421,7 +421,7 @@ namespace LD_CALIB
 				}
 				
 				s0 = Strings.Split(s2, " ");
-				bx = new byte[s0.Length - 1 + 1];
+				bx = new byte[s0.Length];
 				Int16 tox = Convert.ToInt16(bx.Length);
 				tout = 5;
 				if (!GetResponce_PJ(ref tox, ref tout, ref bx))
@@ -492,7 +492,7 @@ namespace LD_CALIB
 				// A failed open is closed here; the callers close only an opened link.
 				ComClose_PJ();
 				Module1.pErrorCode = "100";
-				Module1.pErrorCmmt = Conversions.ToString("PJ " + Interaction.IIf(Module1.pLVMode, "Comm", "Socket") + " Open Error!!");
+				Module1.pErrorCmmt = "PJ " + (Module1.pLVMode ? "Comm" : "Socket") + " Open Error!!";
 				return false;
 			}
 		}
@@ -590,7 +590,7 @@ namespace LD_CALIB
 			{
 				// The caller's array is always replaced with a new one of length ilen, even when
 				// the read fails.
-				Rcvbuf = new byte[ilen - 1 + 1];
+				Rcvbuf = new byte[ilen];
 				if (Module1.pLVMode)
 				{ // RS232 Mode
 					float tgtTm = (float) DateAndTime.Timer;
@@ -618,7 +618,7 @@ namespace LD_CALIB
 						Application.DoEvents();
 					} while (!(PJ_Serial.BytesToRead >= ilen));
 					
-					PJ_Serial.Read(Rcvbuf, 0, (int) ilen);
+					PJ_Serial.Read(Rcvbuf, 0, ilen);
 					return true;
 				} // Receive data timeout loop End
 				// LAN mode
@@ -628,7 +628,7 @@ namespace LD_CALIB
 				{
 					if ((objSck.Available >= ilen))
 					{
-						objStm.Read(Rcvbuf, 0, (int) ilen);
+						objStm.Read(Rcvbuf, 0, ilen);
 						return true;
 					}
 					Application.DoEvents();
