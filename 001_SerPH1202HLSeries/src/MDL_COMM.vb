@@ -193,35 +193,35 @@ Module MDL_COMM
         Try
             Dim sCheckSum As Double = 0
             Dim sendData() As Byte
-            Dim data_1 As String()
+            Dim cmdAry As String()
             ' cmd_ is a list of hex bytes separated by spaces, and the last token is either a byte
             ' or CKS. A token that is not valid hex throws and ends in code 112.
-            data_1 = cmd_.Split(" ")
-            ReDim sendData(data_1.Length - 1)
-            For j = 0 To data_1.Length - 2
-                sendData(j) = CByte("&H" & data_1(j))
+            cmdAry = cmd_.Split(" ")
+            ReDim sendData(cmdAry.Length - 1)
+            For j = 0 To cmdAry.Length - 2
+                sendData(j) = CByte("&H" & cmdAry(j))
                 sCheckSum = sCheckSum + sendData(j)
             Next
 
-            If data_1(data_1.Length - 1).ToUpper = "CKS" Then
+            If cmdAry(cmdAry.Length - 1).ToUpper = "CKS" Then
                 ' The checksum is the low byte of the sum of all tokens before the last. For
                 ' example, "FF 02 CKS" sums to 257 and sends 01. A last token other than CKS is
                 ' sent as given.
-                data_1(data_1.Length - 1) = CByte(sCheckSum Mod 256).ToString("X02")
+                cmdAry(cmdAry.Length - 1) = CByte(sCheckSum Mod 256).ToString("X02")
             End If
-            sendData(data_1.Length - 1) = CByte("&H" & data_1(data_1.Length - 1))
+            sendData(cmdAry.Length - 1) = CByte("&H" & cmdAry(cmdAry.Length - 1))
 
             If SendCommand_PJ(sendData, 5, dc_) = False Then Return False
-            Dim data_2 As String()
+            Dim ackAry As String()
             ' The ack pattern uses the same format. Its token count sets how many bytes are read,
             ' and XX matches any byte.
-            data_2 = ack_.Split(" ")
-            ReDim sendData(data_2.Length - 1)
+            ackAry = ack_.Split(" ")
+            ReDim sendData(ackAry.Length - 1)
 
             If GetResponce_PJ(sendData.Length, 5, sendData, dc_) = False Then Return False
-            For j = 0 To data_2.Length - 1
-                If data_2(j).ToUpper = "XX" Then
-                ElseIf sendData(j) <> CByte("&H" & data_2(j)) Then
+            For j = 0 To ackAry.Length - 1
+                If ackAry(j).ToUpper = "XX" Then
+                ElseIf sendData(j) <> CByte("&H" & ackAry(j)) Then
                     pErrorCode = "108"
                     pErrorCmmt = "Ack Data is incorrect!!"
                     Return False

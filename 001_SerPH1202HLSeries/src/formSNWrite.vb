@@ -10,7 +10,7 @@ Public Class formSNWrite
 
     Dim pLocalStatus As eLocalStatus
 
-    Private Sub formUsage_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub formSNWrite_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Only a failed write reports Abort; closing the dialog before any write also reports OK.
         If pLocalStatus = eLocalStatus.nERROR Then
             Me.DialogResult = Windows.Forms.DialogResult.Abort
