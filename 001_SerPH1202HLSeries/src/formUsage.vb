@@ -17,10 +17,10 @@ Public Class formUsage
     ''' Indexed by eHOUR_MODE, six slots 0 to 5. pUsage holds the edited hours, and pUsage_ORG the
     ''' hours from the last READ, -1 until then.
     ''' </summary>
-    Dim pUsage(5) As Long
-    Dim pUsage_ORG(5) As Long
+    Dim pUsage(eHOUR_MODE.nMAX_NUM_ - 1) As Long
+    Dim pUsage_ORG(eHOUR_MODE.nMAX_NUM_ - 1) As Long
     Dim pCurMode As formMain.eHOUR_MODE
-    Dim pLABEL(5) As Label
+    Dim pLABEL(eHOUR_MODE.nMAX_NUM_ - 1) As Label
     ''' <summary>
     ''' True after the first successful READ. RESET stays disabled until then, so it never writes
     ''' the -1 placeholders.
@@ -90,7 +90,7 @@ Public Class formUsage
 
             Case eLocalStatus.nNONE
                 Dim ii As Integer
-                For ii = 0 To 5
+                For ii = 0 To eHOUR_MODE.nMAX_NUM_ - 1
                     pLABEL(ii).Text = ""
                 Next
 
@@ -103,7 +103,7 @@ Public Class formUsage
 
                 Dim ii As Integer
 
-                For ii = 0 To 5
+                For ii = 0 To eHOUR_MODE.nMAX_NUM_ - 1
                     pLABEL(ii).Text = pUsage(ii).ToString
                 Next
 
@@ -178,27 +178,24 @@ Public Class formUsage
             End If
         End If
 
-        Dim prev_state As eLocalStatus
-        prev_state = pLocalStatus
+        Dim read_usage(eHOUR_MODE.nMAX_NUM_ - 1) As Long
 
-        Dim g(5) As Long
-
-        ' Reads go into the local g, so a failure leaves pUsage and pUsage_ORG as they were. PANEL
-        ' is never read, so its slot ends as 0.
-        If formMain.cmdGET_HOUR_PJ(g(eHOUR_MODE.nLAMP), g(eHOUR_MODE.nFILTER), g(eHOUR_MODE.nPJ)) = False Then
+        ' Reads go into the local read_usage, so a failure leaves pUsage and pUsage_ORG as they
+        ' were. PANEL is never read, so its slot ends as 0.
+        If formMain.cmdGET_HOUR_PJ(read_usage(eHOUR_MODE.nLAMP), read_usage(eHOUR_MODE.nFILTER), read_usage(eHOUR_MODE.nPJ)) = False Then
 
             formUpdate(eLocalStatus.nERROR)
             Return
 
         End If
 
-        If formMain.cmdHOUR_DIFFUSER(False, g(eHOUR_MODE.nDIFFUSER)) = False Then
+        If formMain.cmdHOUR_DIFFUSER(False, read_usage(eHOUR_MODE.nDIFFUSER)) = False Then
 
             formUpdate(eLocalStatus.nERROR)
             Return
         End If
 
-        If formMain.cmdHOUR_PHOSPHER(False, g(eHOUR_MODE.nPHOSPHER)) = False Then
+        If formMain.cmdHOUR_PHOSPHER(False, read_usage(eHOUR_MODE.nPHOSPHER)) = False Then
 
             formUpdate(eLocalStatus.nERROR)
             Return
@@ -207,10 +204,10 @@ Public Class formUsage
 
         Dim ii As Integer
 
-        For ii = 0 To g.Length - 1
+        For ii = 0 To read_usage.Length - 1
 
-            pUsage_ORG(ii) = g(ii)
-            pUsage(ii) = g(ii)
+            pUsage_ORG(ii) = read_usage(ii)
+            pUsage(ii) = read_usage(ii)
 
         Next
 
@@ -228,7 +225,7 @@ Public Class formUsage
 
     Private Sub btSET_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSET.Click
 
-        Dim g(5) As Long
+        Dim read_usage(eHOUR_MODE.nMAX_NUM_ - 1) As Long
 
         Select Case pCurMode
 
@@ -244,7 +241,7 @@ Public Class formUsage
                 ' Pause between the write and the read that verifies it.
                 waitloop(1)
 
-                If formMain.cmdGET_HOUR_PJ(g(eHOUR_MODE.nLAMP), g(eHOUR_MODE.nFILTER), g(eHOUR_MODE.nPJ)) = False Then
+                If formMain.cmdGET_HOUR_PJ(read_usage(eHOUR_MODE.nLAMP), read_usage(eHOUR_MODE.nFILTER), read_usage(eHOUR_MODE.nPJ)) = False Then
 
                     formUpdate(eLocalStatus.nERROR)
                     Return
@@ -261,7 +258,7 @@ Public Class formUsage
 
                 waitloop(1)
 
-                If formMain.cmdHOUR_PHOSPHER(False, g(eHOUR_MODE.nPHOSPHER)) = False Then
+                If formMain.cmdHOUR_PHOSPHER(False, read_usage(eHOUR_MODE.nPHOSPHER)) = False Then
 
                     formUpdate(eLocalStatus.nERROR)
                     Return
@@ -276,7 +273,7 @@ Public Class formUsage
                 End If
 
                 waitloop(1)
-                If formMain.cmdHOUR_DIFFUSER(False, g(eHOUR_MODE.nDIFFUSER)) = False Then
+                If formMain.cmdHOUR_DIFFUSER(False, read_usage(eHOUR_MODE.nDIFFUSER)) = False Then
 
                     formUpdate(eLocalStatus.nERROR)
                     Return
@@ -292,7 +289,7 @@ Public Class formUsage
 
         ' Only the component just written is compared. Code "015" marks a SET verify failure,
         ' "014" a RESET one.
-        If pUsage(pCurMode) <> g(pCurMode) Then
+        If pUsage(pCurMode) <> read_usage(pCurMode) Then
 
             pErrorCode = "015"
             pErrorCmmt = "Verify Error!!"
@@ -374,36 +371,36 @@ Public Class formUsage
 
         waitloop(1)
 
-        Dim g(5) As Long
+        Dim read_usage(eHOUR_MODE.nMAX_NUM_ - 1) As Long
 
-        If formMain.cmdGET_HOUR_PJ(g(eHOUR_MODE.nLAMP), g(eHOUR_MODE.nFILTER), g(eHOUR_MODE.nPJ)) = False Then
-
-            formUpdate(eLocalStatus.nERROR)
-            Return
-
-        End If
-
-        If formMain.cmdHOUR_DIFFUSER(False, g(eHOUR_MODE.nDIFFUSER)) = False Then
+        If formMain.cmdGET_HOUR_PJ(read_usage(eHOUR_MODE.nLAMP), read_usage(eHOUR_MODE.nFILTER), read_usage(eHOUR_MODE.nPJ)) = False Then
 
             formUpdate(eLocalStatus.nERROR)
             Return
 
         End If
 
-        If formMain.cmdHOUR_PHOSPHER(False, g(eHOUR_MODE.nPHOSPHER)) = False Then
+        If formMain.cmdHOUR_DIFFUSER(False, read_usage(eHOUR_MODE.nDIFFUSER)) = False Then
 
             formUpdate(eLocalStatus.nERROR)
             Return
 
         End If
 
-        ' The panel is neither written nor read, so its slot in g stays 0 and is left out of the
-        ' check.
-        For ii = 0 To g.Length - 1
+        If formMain.cmdHOUR_PHOSPHER(False, read_usage(eHOUR_MODE.nPHOSPHER)) = False Then
+
+            formUpdate(eLocalStatus.nERROR)
+            Return
+
+        End If
+
+        ' The panel is neither written nor read, so its slot in read_usage stays 0 and is left out
+        ' of the check.
+        For ii = 0 To read_usage.Length - 1
 
             If ii <> eHOUR_MODE.nPANEL Then
 
-                If pUsage(ii) <> g(ii) Then
+                If pUsage(ii) <> read_usage(ii) Then
 
                     pErrorCode = "014"
                     pErrorCmmt = "Verify Error!!"
