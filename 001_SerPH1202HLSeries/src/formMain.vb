@@ -642,7 +642,7 @@ Public Class formMain
             For i As Integer = 0 To aTime.Length - 1
                 aSData &= aTime(i).ToString & IIf(i = aTime.Length - 1, "", ",")
             Next i
-            If SetMyIniParam(aName, "DATA", "USAGE", aSData) = "_ERR_" Then
+            If SetMyIniParam(aName, "DATA", "USAGE", aSData) = CHR_ERROR Then
                 pErrorCode = "009"
                 pErrorCmmt = "Log file writing was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -658,7 +658,7 @@ Public Class formMain
             For i As Integer = 0 To aMCGD.Length - 1
                 aSData &= aMCGD(i).ToString("X02")
             Next i
-            If SetMyIniParam(aName, "DATA", "MCGD", aSData) = "_ERR_" Then
+            If SetMyIniParam(aName, "DATA", "MCGD", aSData) = CHR_ERROR Then
                 pErrorCode = "009"
                 pErrorCmmt = "Log file writing was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -674,7 +674,7 @@ Public Class formMain
             For i As Integer = 0 To aHomePos.Length - 1
                 aSData &= aHomePos(i).ToString("X02")
             Next i
-            If SetMyIniParam(aName, "DATA", "HOMEPOS", aSData) = "_ERR_" Then
+            If SetMyIniParam(aName, "DATA", "HOMEPOS", aSData) = CHR_ERROR Then
                 pErrorCode = "009"
                 pErrorCmmt = "Log file writing was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -714,7 +714,7 @@ Public Class formMain
 
             Dim aSData As String
             aSData = GetMyIniParam(aName, "DATA", "USAGE")
-            If aSData = "_ERR_" Then
+            If aSData = CHR_ERROR Then
                 pErrorCode = "008"
                 pErrorCmmt = "Log file reading was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -761,7 +761,7 @@ Public Class formMain
             waitloop(1)
 
             aSData = GetMyIniParam(aName, "DATA", "MCGD")
-            If aSData = "_ERR_" Then
+            If aSData = CHR_ERROR Then
                 pErrorCode = "008"
                 pErrorCmmt = "Log file reading was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -790,7 +790,7 @@ Public Class formMain
             waitloop(1)
 
             aSData = GetMyIniParam(aName, "DATA", "HOMEPOS")
-            If aSData = "_ERR_" Then
+            If aSData = CHR_ERROR Then
                 pErrorCode = "008"
                 pErrorCmmt = "Log file reading was failure!!"
                 formUpdate(eMainStatus.nERROR)
@@ -997,28 +997,28 @@ Public Class formMain
             aFileName = My.Application.Info.DirectoryPath & "\" & MyIniFile     'FIL004 2012/08/09
 
             pPJ_Port = GetMyIniParam(aFileName, "COMM", "PJ")
-            If pPJ_Port = "_ERR_" Then pPJ_Port = fDefPort
+            If pPJ_Port = CHR_ERROR Then pPJ_Port = fDefPort
 
             pPJ_Baud = GetMyIniParam(aFileName, "COMM", "BAUDRATE")
-            If pPJ_Baud = "_ERR_" Then pPJ_Baud = fDefBaud
+            If pPJ_Baud = CHR_ERROR Then pPJ_Baud = fDefBaud
 
             If pIPAddress = "" Then
                 pIPAddress = GetMyIniParam(aFileName, "COMM", "LAN")
-                If pIPAddress = "_ERR_" Then pIPAddress = fDefIP
+                If pIPAddress = CHR_ERROR Then pIPAddress = fDefIP
             End If
 
             Dim aLCBPort As String
             aLCBPort = GetMyIniParam(aFileName, "LAN", "Port")
-            If aLCBPort = "_ERR_" Then aLCBPort = fDefLanPort
+            If aLCBPort = CHR_ERROR Then aLCBPort = fDefLanPort
             ' Val gives 0 for text that does not start with a number.
             pLan_Port = Val(aLCBPort)
 
-            ' If the first entry of a model list is "_ERR_", the whole load fails.
+            ' If the first entry of a model list is CHR_ERROR, the whole load fails.
             pModelList = GetMyIniKeyNum(aFileName, "MODEL", "M", 1)
-            If pModelList(0) = "_ERR_" Then Return False
+            If pModelList(0) = CHR_ERROR Then Return False
 
             pModelList_DC = GetMyIniKeyNum(aFileName, "MODEL_DC", "M", 1)
-            If pModelList_DC(0) = "_ERR_" Then Return False
+            If pModelList_DC(0) = CHR_ERROR Then Return False
 
         Catch ex As Exception
             Return False
@@ -1035,17 +1035,17 @@ Public Class formMain
             aFileName = My.Application.Info.DirectoryPath & "\" & MyIniFile
 
             If pCinemaMode Then
-                If SetMyIniParam(aFileName, "COMM", "LAN", pIPAddress) = "_ERR_" Then
+                If SetMyIniParam(aFileName, "COMM", "LAN", pIPAddress) = CHR_ERROR Then
                     Return False
                 End If
-                If SetMyIniParam(aFileName, "LAN", "Port", pLan_Port.ToString) = "_ERR_" Then
+                If SetMyIniParam(aFileName, "LAN", "Port", pLan_Port.ToString) = CHR_ERROR Then
                     Return False
                 End If
             Else
-                If SetMyIniParam(aFileName, "COMM", "PJ", pPJ_Port) = "_ERR_" Then
+                If SetMyIniParam(aFileName, "COMM", "PJ", pPJ_Port) = CHR_ERROR Then
                     Return False
                 End If
-                If SetMyIniParam(aFileName, "COMM", "BAUDRATE", pPJ_Baud) = "_ERR_" Then
+                If SetMyIniParam(aFileName, "COMM", "BAUDRATE", pPJ_Baud) = CHR_ERROR Then
                     Return False
                 End If
             End If
@@ -1064,7 +1064,7 @@ Public Class formMain
 
             Dim aGain As String
             aGain = GetMyIniParam(aFileName, "CinemaGain", "Gain")
-            If aGain = "_ERR_" Then
+            If aGain = CHR_ERROR Then
                 Return False
             End If
             pLD_CALIB_DCGain = CSng(aGain)
