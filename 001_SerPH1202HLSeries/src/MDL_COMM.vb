@@ -211,14 +211,14 @@ Module MDL_COMM
             End If
             sendData(cmdAry.Length - 1) = CByte("&H" & cmdAry(cmdAry.Length - 1))
 
-            If SendCommand_PJ(sendData, 5, dc_) = False Then Return False
+            If SendCommand_PJ(sendData, fTimeOut, dc_) = False Then Return False
             Dim ackAry As String()
             ' The ack pattern uses the same format. Its token count sets how many bytes are read,
             ' and XX matches any byte.
             ackAry = ack_.Split(" ")
             ReDim sendData(ackAry.Length - 1)
 
-            If GetResponce_PJ(sendData.Length, 5, sendData, dc_) = False Then Return False
+            If GetResponce_PJ(sendData.Length, fTimeOut, sendData, dc_) = False Then Return False
             For j = 0 To ackAry.Length - 1
                 If ackAry(j).ToUpper = "XX" Then
                 ElseIf sendData(j) <> CByte("&H" & ackAry(j)) Then

@@ -1233,10 +1233,8 @@ Public Class formMain
         Try
             Dim aSum As Double
             aSum = 0.0
-            Dim aCmd As String
-            aCmd = [aS]
             Dim aCmdAry() As String
-            aCmdAry = aCmd.Split(" ")
+            aCmdAry = [aS].Split(" ")
             Dim aSendData As Byte()
             ReDim aSendData(aCmdAry.Length - 1)
 
@@ -1249,16 +1247,15 @@ Public Class formMain
             aSendData(aCmdAry.Length - 1) = CByte(aSum Mod 256)
 
             If Not ComOpen_PJ(pCinemaMode) Then Return False
-            If Not SendCommand_PJ(aSendData, 5, pCinemaMode) Then Return False
-            aCmd = aR
-            aCmdAry = aCmd.Split(" ")
+            If Not SendCommand_PJ(aSendData, fTimeOut, pCinemaMode) Then Return False
+            aCmdAry = aR.Split(" ")
             ' Reply size is the header pattern, 128 memory bytes and one checksum byte. That is
             ' 136 bytes on LV (7 header tokens) and 138 on DC (9).
             ReDim aSendData(128 + aCmdAry.Length)
             ' buf is ByRef because this line replaces the caller's array with a fresh 128-byte
             ' one.
             ReDim buf(127)
-            If Not GetResponce_PJ(aSendData.Length, 5, aSendData, pCinemaMode) Then Return False
+            If Not GetResponce_PJ(aSendData.Length, fTimeOut, aSendData, pCinemaMode) Then Return False
             ' Positions marked xx are not checked; every other header byte must match exactly.
             For i = 0 To aCmdAry.Length - 1
                 If aCmdAry(i).ToUpper <> "XX" Then
@@ -1299,10 +1296,8 @@ Public Class formMain
         Try
             Dim aSum As Double
             aSum = 0.0
-            Dim aCmd As String
-            aCmd = [aS]
             Dim aCmdAry() As String
-            aCmdAry = aCmd.Split(" ")
+            aCmdAry = [aS].Split(" ")
             Dim aSendData As Byte()
             ' This string has no CKS token. The array holds 19 header bytes, 128 memory bytes and
             ' the checksum, 148 in all, and the checksum covers both header and data. buf must
@@ -1320,11 +1315,10 @@ Public Class formMain
             aSendData(aSendData.Length - 1) = CByte(aSum Mod 256)
 
             If Not ComOpen_PJ(pCinemaMode) Then Return False
-            If Not SendCommand_PJ(aSendData, 5, pCinemaMode) Then Return False
-            aCmd = aR
-            aCmdAry = aCmd.Split(" ")
+            If Not SendCommand_PJ(aSendData, fTimeOut, pCinemaMode) Then Return False
+            aCmdAry = aR.Split(" ")
             ReDim aSendData(aCmdAry.Length - 1)
-            If Not GetResponce_PJ(aSendData.Length, 5, aSendData, pCinemaMode) Then Return False
+            If Not GetResponce_PJ(aSendData.Length, fTimeOut, aSendData, pCinemaMode) Then Return False
             For i = 0 To aCmdAry.Length - 1
                 If aCmdAry(i).ToUpper <> "XX" Then
                     If aSendData(i) <> CByte("&H" & aCmdAry(i)) Then
@@ -1664,7 +1658,7 @@ Public Class formMain
     Private Function cmdMCGD_CTL(ByVal write_ As Boolean, ByRef data16 As Byte()) As Boolean
         Dim [aS], aR As String
         Dim aStatus(0) As Byte
-        Dim i, j As Integer
+        Dim i As Integer
         aStatus(0) = &H0
         If write_ Then
             lbINFO.Text = "MCGD WRITE..."                    'INF003 2014/05/22
@@ -1725,7 +1719,7 @@ Public Class formMain
     Private Function cmdHOME_POS_CTL(ByVal write_ As Boolean, ByRef data4 As Byte()) As Boolean
         Dim [aS], aR As String
         Dim aStatus(0) As Byte
-        Dim i, j As Integer
+        Dim i As Integer
         aStatus(0) = &H0
         If write_ Then
             lbINFO.Text = "HOME POS WRITE..."               'INF003 2014/05/22
