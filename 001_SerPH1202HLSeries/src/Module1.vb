@@ -119,8 +119,8 @@ Module Module1
         Dim curDir As String = My.Computer.FileSystem.CurrentDirectory()
 
         Try
-            Dim ex As String = My.Application.Info.DirectoryPath
-            My.Computer.FileSystem.CurrentDirectory = ex
+            Dim appDir As String = My.Application.Info.DirectoryPath
+            My.Computer.FileSystem.CurrentDirectory = appDir
             Dim pPath As String = My.Computer.FileSystem.GetParentPath(data)
             pPath = My.Computer.FileSystem.GetDirectoryInfo(pPath).FullName
             Dim fn As String = My.Computer.FileSystem.GetName(data)

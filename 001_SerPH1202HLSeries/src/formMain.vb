@@ -86,16 +86,16 @@ Public Class formMain
         pIPAddress = ""
         pLowPowerMode = False
         pCinemaMode = False
-        Dim aCmmt As String
-        aCmmt = Command.ToUpper
+        Dim aCommandLine As String
+        aCommandLine = Command.ToUpper
         ' Both "/DC" and "/DC=<address>" select DC mode; only the second also sets the IP address.
         ' It is set before initDatafromFile, which loads the ini address only when pIPAddress is
         ' still empty.
-        If aCmmt.StartsWith("/DC") Then
+        If aCommandLine.StartsWith("/DC") Then
             pCinemaMode = True
         End If
-        If aCmmt.StartsWith("/DC=") Then
-            pIPAddress = aCmmt.Replace("/DC=", "").Trim
+        If aCommandLine.StartsWith("/DC=") Then
+            pIPAddress = aCommandLine.Replace("/DC=", "").Trim
         End If
 
         If Not initDatafromFile() Then
@@ -389,14 +389,14 @@ Public Class formMain
         fFlg = True
         Try
             If e.KeyCode = Keys.Enter Then
-                Dim aCmmt As String     'INP004 2014/08/26
-                aCmmt = cmbPORT.Text
+                Dim aAddress As String     'INP004 2014/08/26
+                aAddress = cmbPORT.Text
                 Dim aCnt As Integer     'INP004 2014/08/26
                 aCnt = 0                'INP004 2014/08/26
-                For i = 1 To aCmmt.Length     'INP004 2014/08/26
-                    If Mid(aCmmt, i, 1) = "." Then aCnt += 1      'INP004 2014/08/26
+                For i = 1 To aAddress.Length     'INP004 2014/08/26
+                    If Mid(aAddress, i, 1) = "." Then aCnt += 1      'INP004 2014/08/26
                 Next i      'INP004 2014/08/26
-                If aCnt <> 3 Or aCmmt = "" Or Not IsNumeric(aCmmt.Replace(".", "")) Then     'INF003 2014/08/29
+                If aCnt <> 3 Or aAddress = "" Or Not IsNumeric(aAddress.Replace(".", "")) Then     'INF003 2014/08/29
                     MsgBox("Input data is incorrect!!", MsgBoxStyle.Critical)      'INP004 2014/08/26
                     cmbPORT.Text = pIPAddress
                     cmbPORT.BackColor = Color.White
@@ -1007,11 +1007,11 @@ Public Class formMain
                 If pIPAddress = CHR_ERROR Then pIPAddress = fDefIP
             End If
 
-            Dim aLCBPort As String
-            aLCBPort = GetMyIniParam(aFileName, "LAN", "Port")
-            If aLCBPort = CHR_ERROR Then aLCBPort = fDefLanPort
+            Dim aLanPort As String
+            aLanPort = GetMyIniParam(aFileName, "LAN", "Port")
+            If aLanPort = CHR_ERROR Then aLanPort = fDefLanPort
             ' Val gives 0 for text that does not start with a number.
-            pLan_Port = Val(aLCBPort)
+            pLan_Port = Val(aLanPort)
 
             ' If the first entry of a model list is CHR_ERROR, the whole load fails.
             pModelList = GetMyIniKeyNum(aFileName, "MODEL", "M", 1)
