@@ -67,9 +67,9 @@ Public Module Harness
 
     ''' <summary>A fresh ini beside the tool and a shown main window, as the tool starts.</summary>
     Public Function OpenMain(Optional ini As String = Nothing) As formMain
-        File.Copy(Path.Combine(RepoRoot(), "001_SerPH1202HLSeries", "src", "Ser_PH1202HLSeries.ini"), IniFile, True)
+        File.Copy(Path.Combine(RepoRoot(), "Ser_PH1202HLSeries", "Ser_PH1202HLSeries.ini"), IniFile, True)
         If ini IsNot Nothing Then File.WriteAllText(IniFile, ini)
-        File.Copy(Path.Combine(RepoRoot(), "002_LDCALIB", "src", "LD_CALIB.ini"), Path.Combine(ToolDir, "Bin", "LD_CALIB.ini"), True)
+        File.Copy(Path.Combine(RepoRoot(), "LD_CALIB", "LD_CALIB.ini"), Path.Combine(ToolDir, "Bin", "LD_CALIB.ini"), True)
         File.Delete(Path.Combine(ToolDir, "Bin", "EEPROM.bin"))
         For Each d In {"File", "Result"}
             If Directory.Exists(Path.Combine(ToolDir, d)) Then Directory.Delete(Path.Combine(ToolDir, d), True)
